@@ -153,6 +153,12 @@ Namespace AxWMPLib
             RaiseEvent PlayStateChange(Me, New _WMPOCXEvents_PlayStateChangeEvent(intState))
         End Sub
 
+        ' A disposed player stops with its clock.
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            objTicker.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
 

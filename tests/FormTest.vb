@@ -1,0 +1,152 @@
+Imports System.Collections.Generic
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+Imports System.Threading
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Opens the program's forms on a carTunesDB.mdb made from the schema in Application.StartupPath,
+''' and answers their message boxes and folder browser as a user would.
+''' </summary>
+Public MustInherit Class FormTest
+    Implements IDisposable
+
+    Protected strMusicDir As String = Path.Combine(Path.GetTempPath(), "CarTunesTestMusic")
+    ' Answers to the message boxes in the order they show; OK once the queue is empty.
+    Protected objAnswers As New Queue(Of DialogResult)
+    Protected lstMessages As New List(Of String)
+    Private WithEvents objAnswerer As New System.Windows.Forms.Timer With {.Interval = 50}
+
+    Public Sub New()
+        Dim strDBFile As String = Path.Combine(Application.StartupPath, "carTunesDB.mdb")
+        If File.Exists(strDBFile) Then File.Delete(strDBFile)
+        If Directory.Exists(strMusicDir) Then Directory.Delete(strMusicDir, True)
+        Directory.CreateDirectory(strMusicDir)
+        Run("sqlite3", """" & strDBFile & """", File.ReadAllText(Path.Combine(Application.StartupPath, "carTunesDB.sql")))
+        objAnswerer.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            objForm.Close()
+        Next
+        objAnswerer.Dispose()
+    End Sub
+
+    Private Sub Run(ByVal strProgram As String, ByVal strArguments As String, Optional ByVal strInput As String = "")
+        Dim objInfo As New ProcessStartInfo(strProgram, strArguments) With {.UseShellExecute = False, .RedirectStandardInput = True}
+        Using objProcess As Process = Process.Start(objInfo)
+            objProcess.StandardInput.Write(strInput)
+            objProcess.StandardInput.Close()
+            objProcess.WaitForExit()
+            Assert.Equal(0, objProcess.ExitCode)
+        End Using
+    End Sub
+
+    Protected Sub RunSQL(ByVal strSQL As String)
+        Run("sqlite3", """" & Path.Combine(Application.StartupPath, "carTunesDB.mdb") & """", strSQL)
+    End Sub
+
+    Protected Function QuerySQL(ByVal strSQL As String) As String
+        Dim objInfo As New ProcessStartInfo("sqlite3", """" & Path.Combine(Application.StartupPath, "carTunesDB.mdb") & """ """ & strSQL & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using objProcess As Process = Process.Start(objInfo)
+            Return objProcess.StandardOutput.ReadToEnd().Trim()
+        End Using
+    End Function
+
+    Protected Sub AddSong(ByVal strArtist As String, ByVal strAlbum As String, ByVal strTitle As String, Optional ByVal strLocation As String = "")
+        RunSQL("INSERT INTO Songs(Artist, Album, Title, Location) VALUES('" & strArtist & "', '" & strAlbum & "', '" & strTitle & "', '" & strLocation & "');")
+    End Sub
+
+    ''' <summary>
+    ''' Makes a silent, tagged .mp3 or .wma file under the music folder with ffmpeg.
+    ''' </summary>
+    Protected Function MakeMusicFile(ByVal strRelativePath As String, ByVal strTitle As String, ByVal strArtist As String, ByVal strAlbum As String, Optional ByVal intSeconds As Integer = 30) As String
+        Dim strFile As String = Path.Combine(strMusicDir, strRelativePath)
+        Directory.CreateDirectory(Path.GetDirectoryName(strFile))
+        Run("ffmpeg", "-v error -f lavfi -i anullsrc=r=8000:cl=mono -t " & intSeconds & " -metadata title=""" & strTitle & _
+            """ -metadata artist=""" & strArtist & """ -metadata album=""" & strAlbum & """ -metadata composer=Composer" & _
+            " -metadata genre=Rock -metadata comment=Comment """ & strFile & """")
+        Return strFile
+    End Function
+
+    ''' <summary>
+    ''' Opens the main window as the program does, behind the trial notice.
+    ''' </summary>
+    Protected Function OpenMain() As Form1
+        objAnswers.Enqueue(DialogResult.OK)
+        Dim objForm As New Form1
+        objForm.Show()
+        Pump()
+        Return objForm
+    End Function
+
+    Protected Function Find(ByVal objForm As Form, ByVal strName As String) As Control
+        Return objForm.Controls.Find(strName, True)(0)
+    End Function
+
+    Protected Sub Click(ByVal objForm As Form, ByVal strName As String)
+        CType(Find(objForm, strName), Button).PerformClick()
+        Pump()
+    End Sub
+
+    Protected Function Items(ByVal objForm As Form1) As String()
+        Dim lbxSongs As ListBox = Find(objForm, "lbxSongs")
+        Return lbxSongs.Items.Cast(Of Object).Select(Function(objItem) lbxSongs.GetItemText(objItem)).ToArray()
+    End Function
+
+    Protected Function Selected(ByVal objForm As Form1) As Integer
+        Return CType(Find(objForm, "lbxSongs"), ListBox).SelectedIndex
+    End Function
+
+    Protected Sub SelectRow(ByVal objForm As Form1, ByVal intRow As Integer)
+        CType(Find(objForm, "lbxSongs"), ListBox).SelectedIndex = intRow
+    End Sub
+
+    ''' <summary>
+    ''' The private member of a form, read as the form holds it.
+    ''' </summary>
+    Protected Function Member(ByVal objForm As Form, ByVal strName As String) As Object
+        Return objForm.GetType().GetField(strName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(objForm)
+    End Function
+
+    Protected Function CallPrivate(ByVal objForm As Form, ByVal strName As String, ByVal ParamArray arrArguments() As Object) As Object
+        Return objForm.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objForm, arrArguments)
+    End Function
+
+    ''' <summary>
+    ''' Handles the form's events until the condition holds or the seconds have passed.
+    ''' </summary>
+    Protected Function WaitFor(ByVal objCondition As Func(Of Boolean), Optional ByVal dblSeconds As Double = 5) As Boolean
+        Dim objClock As Stopwatch = Stopwatch.StartNew()
+        While Not objCondition() And objClock.Elapsed.TotalSeconds < dblSeconds
+            Pump()
+            Thread.Sleep(20)
+        End While
+        Return objCondition()
+    End Function
+
+    Protected Sub Pump()
+        Application.DoEvents()
+    End Sub
+
+    ' Answers the message box or folder browser that is showing: a message box with the next
+    ' answer, the folder browser with OK on the folder set before it opened.
+    Private Sub objAnswerer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles objAnswerer.Tick
+        For Each objForm As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If objForm.Visible And objForm.Modal Then
+                Dim objText As FieldInfo = objForm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                If objText Is Nothing Then
+                    CType(objForm.Controls.Cast(Of Control).First(Function(objControl) objControl.Text = "OK"), Button).PerformClick()
+                Else
+                    lstMessages.Add(objText.GetValue(objForm))
+                    objForm.DialogResult = If(objAnswers.Count > 0, objAnswers.Dequeue(), DialogResult.OK)
+                End If
+            End If
+        Next
+    End Sub
+End Class
