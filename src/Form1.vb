@@ -720,6 +720,7 @@ Public Class Form1
             ' Shuffle is on only for the exact text "1".
             If strShuffleDefault = "1" Then
                 shtShuffleMode = 1
+                btnShuffle.Text = "Shuffle ON"
             Else
                 shtShuffleMode = 0
             End If

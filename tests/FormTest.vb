@@ -94,9 +94,9 @@ Public MustInherit Class FormTest
         Pump()
     End Sub
 
-    Protected Function Items(ByVal objForm As Form1) As String()
-        Dim lbxSongs As ListBox = Find(objForm, "lbxSongs")
-        Return lbxSongs.Items.Cast(Of Object).Select(Function(objItem) lbxSongs.GetItemText(objItem)).ToArray()
+    Protected Function Items(ByVal objForm As Form, Optional ByVal strList As String = "lbxSongs") As String()
+        Dim lbxList As ListBox = Find(objForm, strList)
+        Return lbxList.Items.Cast(Of Object).Select(Function(objItem) lbxList.GetItemText(objItem)).ToArray()
     End Function
 
     Protected Function Selected(ByVal objForm As Form1) As Integer
