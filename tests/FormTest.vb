@@ -63,14 +63,21 @@ Public MustInherit Class FormTest
     End Sub
 
     ''' <summary>
-    ''' Makes a silent, tagged .mp3 or .wma file under the music folder with ffmpeg.
+    ''' Makes a silent .mp3 or .wma file under the music folder with ffmpeg, tagged as a tagger does.
     ''' </summary>
     Protected Function MakeMusicFile(ByVal strRelativePath As String, ByVal strTitle As String, ByVal strArtist As String, ByVal strAlbum As String, Optional ByVal intSeconds As Integer = 30) As String
         Dim strFile As String = Path.Combine(strMusicDir, strRelativePath)
         Directory.CreateDirectory(Path.GetDirectoryName(strFile))
-        Run("ffmpeg", "-v error -f lavfi -i anullsrc=r=8000:cl=mono -t " & intSeconds & " -metadata title=""" & strTitle & _
-            """ -metadata artist=""" & strArtist & """ -metadata album=""" & strAlbum & """ -metadata composer=Composer" & _
-            " -metadata genre=Rock -metadata comment=Comment """ & strFile & """")
+        Run("ffmpeg", "-v error -f lavfi -i anullsrc=r=8000:cl=mono -t " & intSeconds & " """ & strFile & """")
+        Using objFile As TagLib.File = TagLib.File.Create(strFile)
+            objFile.Tag.Title = strTitle
+            objFile.Tag.Performers = {strArtist}
+            objFile.Tag.Album = strAlbum
+            objFile.Tag.Composers = {"Composer"}
+            objFile.Tag.Genres = {"Rock"}
+            objFile.Tag.Comment = "Comment"
+            objFile.Save()
+        End Using
         Return strFile
     End Function
 
