@@ -70,8 +70,8 @@ Public Class Form1Tests
         objAnswers.Enqueue(DialogResult.No)
         Click(objForm, "cmdSync")
         Assert.Equal({"Band > First > Ay", "Band > Second > Bee", "Choir > Third > Sea", "Kept > Kept > Kept"}, Items(objForm))
-        Assert.Equal("Ay|Bee|Sea", QuerySQL("SELECT group_concat(Title, '|') FROM (SELECT Title FROM Songs WHERE Title <> 'Kept' ORDER BY SongID)"))
-        Assert.Equal("Sea|Choir|Composer|Rock|Third|Comment|2004|Y", QuerySQL("SELECT Title, Artist, Composer, Genre, Album, MiscDetails, Year, Synced FROM Songs WHERE Title = 'Sea'"))
+        Assert.Equal("Ay|Bee|Sea", RunSQL("SELECT group_concat(Title, '|') FROM (SELECT Title FROM Songs WHERE Title <> 'Kept' ORDER BY SongID)"))
+        Assert.Equal("Sea|Choir|Composer|Rock|Third|Comment|2004|Y", RunSQL("SELECT Title, Artist, Composer, Genre, Album, MiscDetails, Year, Synced FROM Songs WHERE Title = 'Sea'"))
         Assert.Equal("Done!", lstMessages.Last())
 
         objAnswers.Enqueue(DialogResult.Yes)
@@ -194,9 +194,9 @@ Public Class Form1Tests
     <Fact> Public Sub InsertSongSkipsAnEmptyTitleAndCutsLongValues()
         Dim objForm As Form1 = OpenMain()
         CallPrivate(objForm, "InsertSong", "", "Artist", "", "", "", "", 1L, "2004", 0, 0, "/a.mp3")
-        Assert.Equal("0", QuerySQL("SELECT COUNT(*) FROM Songs"))
+        Assert.Equal("0", RunSQL("SELECT COUNT(*) FROM Songs"))
         CallPrivate(objForm, "InsertSong", " " & New String("t"c, 300), "Artist", "", "", New String("b"c, 300), "", 1L, "20045", 0, 0, New String("l"c, 600))
-        Assert.Equal("256|t|256|2004|512", QuerySQL("SELECT length(Title), substr(Title, 1, 1), length(Album), Year, length(Location) FROM Songs"))
+        Assert.Equal("256|t|256|2004|512", RunSQL("SELECT length(Title), substr(Title, 1, 1), length(Album), Year, length(Location) FROM Songs"))
     End Sub
 
     <Fact> Public Sub AboutShowsTheCredits()

@@ -26,7 +26,7 @@ Public MustInherit Class FormTest
         If File.Exists(strDBFile) Then File.Delete(strDBFile)
         If Directory.Exists(strMusicDir) Then Directory.Delete(strMusicDir, True)
         Directory.CreateDirectory(strMusicDir)
-        Run("sqlite3", """" & strDBFile & """", File.ReadAllText(Path.Combine(Application.StartupPath, "carTunesDB.sql")))
+        RunSQL(File.ReadAllText(Path.Combine(Application.StartupPath, "carTunesDB.sql")))
         objAnswerer.Start()
     End Sub
 
@@ -37,25 +37,23 @@ Public MustInherit Class FormTest
         objAnswerer.Dispose()
     End Sub
 
-    Private Sub Run(ByVal strProgram As String, ByVal strArguments As String, Optional ByVal strInput As String = "")
-        Dim objInfo As New ProcessStartInfo(strProgram, strArguments) With {.UseShellExecute = False, .RedirectStandardInput = True}
+    Private Function Run(ByVal strProgram As String, ByVal strArguments As String, Optional ByVal strInput As String = "") As String
+        Dim objInfo As New ProcessStartInfo(strProgram, strArguments) With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
         Using objProcess As Process = Process.Start(objInfo)
             objProcess.StandardInput.Write(strInput)
             objProcess.StandardInput.Close()
+            Dim strOutput As String = objProcess.StandardOutput.ReadToEnd().Trim()
             objProcess.WaitForExit()
             Assert.Equal(0, objProcess.ExitCode)
+            Return strOutput
         End Using
-    End Sub
+    End Function
 
-    Protected Sub RunSQL(ByVal strSQL As String)
-        Run("sqlite3", """" & Path.Combine(Application.StartupPath, "carTunesDB.mdb") & """", strSQL)
-    End Sub
-
-    Protected Function QuerySQL(ByVal strSQL As String) As String
-        Dim objInfo As New ProcessStartInfo("sqlite3", """" & Path.Combine(Application.StartupPath, "carTunesDB.mdb") & """ """ & strSQL & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using objProcess As Process = Process.Start(objInfo)
-            Return objProcess.StandardOutput.ReadToEnd().Trim()
-        End Using
+    ''' <summary>
+    ''' Runs SQL on the test's database with sqlite3 and returns what it prints.
+    ''' </summary>
+    Protected Function RunSQL(ByVal strSQL As String) As String
+        Return Run("sqlite3", """" & Path.Combine(Application.StartupPath, "carTunesDB.mdb") & """", strSQL)
     End Function
 
     Protected Sub AddSong(ByVal strArtist As String, ByVal strAlbum As String, ByVal strTitle As String, Optional ByVal strLocation As String = "")

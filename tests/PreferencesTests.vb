@@ -38,7 +38,7 @@ Public Class PreferencesTests
         objAnswers.Enqueue(DialogResult.Yes)
         Click(objPrefs, "btnPrefsMLDelLoc")
         Assert.Empty(Items(objPrefs, "lbxMediaLocations"))
-        Assert.Equal("0", QuerySQL("SELECT COUNT(*) FROM MediaLocations"))
+        Assert.Equal("0", RunSQL("SELECT COUNT(*) FROM MediaLocations"))
         Assert.Equal("The media location has been removed.", lstMessages.Last())
     End Sub
 
@@ -54,13 +54,13 @@ Public Class PreferencesTests
         Choose(objPrefs, "radSortBySong", "radShuffleDefaultNo")
         Click(objPrefs, "cmdCancelPage1")
         Assert.True(objPrefs.IsDisposed)
-        Assert.Equal("album|1", QuerySQL("SELECT * FROM Preferences"))
+        Assert.Equal("album|1", RunSQL("SELECT * FROM Preferences"))
 
         objPrefs = OpenPreferences(objMain)
         Choose(objPrefs, "radSortBySong", "radShuffleDefaultNo")
         Click(objPrefs, "cmdApplyPage1")
         Assert.True(objPrefs.IsDisposed)
-        Assert.Equal("SONG|0", QuerySQL("SELECT * FROM Preferences"))
+        Assert.Equal("SONG|0", RunSQL("SELECT * FROM Preferences"))
         Assert.Equal("Preferences updated!", lstMessages.Last())
 
         objMain.Close()
@@ -73,7 +73,7 @@ Public Class PreferencesTests
         Choose(objPrefs, "radSortByArtist", "radShuffleDefaultYes")
         CType(Find(objPrefs, "TabControl1"), TabControl).SelectedIndex = 1
         Click(objPrefs, "cmdApplyPage2")
-        Assert.Equal("ARTIST|1", QuerySQL("SELECT * FROM Preferences"))
+        Assert.Equal("ARTIST|1", RunSQL("SELECT * FROM Preferences"))
 
         objMain.Close()
         objMain = OpenMain()
