@@ -44,7 +44,7 @@ Public Class Form1Tests
     <Fact> Public Sub StartFallsBackToArtistAndShuffleOffForUnknownPreferences()
         AddSong("Beatles", "Help", "Yesterday")
         AddSong("abba", "Waterloo", "Waterloo")
-        RunSQL("UPDATE Preferences SET SortByDefault = 'genre', ShuffleOnByDefault = 'yes';")
+        RunSQL("UPDATE Preferences SET SortByDefault = ?, ShuffleOnByDefault = ?", "genre", "yes")
         Dim objForm As Form1 = OpenMain()
         Assert.Equal({"abba > Waterloo > Waterloo", "Beatles > Help > Yesterday"}, Items(objForm))
         Assert.Equal(0S, Member(objForm, "shtShuffleMode"))
@@ -64,7 +64,7 @@ Public Class Form1Tests
         Assert.Equal({"Sorry, there are no media locations to scan.", "Done!"}, lstMessages.Skip(2).Select(Function(strText) Strings.Left(strText, 44)))
         Assert.Equal({"Kept > Kept > Kept"}, Items(objForm))
 
-        RunSQL("INSERT INTO MediaLocations VALUES('" & strLibrary & "'), ('" & Path.Combine(strMusicDir, "missing") & "');")
+        RunSQL("INSERT INTO MediaLocations VALUES(?), (?)", strLibrary, Path.Combine(strMusicDir, "missing"))
         objAnswers.Enqueue(DialogResult.No)
         Click(objForm, "cmdSync")
         objAnswers.Enqueue(DialogResult.No)

@@ -4,6 +4,7 @@ Imports System.IO
 Imports System.Linq
 Imports System.Reflection
 Imports System.Threading
+Imports Mono.Data.Sqlite
 Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
@@ -37,27 +38,36 @@ Public MustInherit Class FormTest
         objAnswerer.Dispose()
     End Sub
 
-    Private Function Run(ByVal strProgram As String, ByVal strArguments As String, Optional ByVal strInput As String = "") As String
-        Dim objInfo As New ProcessStartInfo(strProgram, strArguments) With {.UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
-        Using objProcess As Process = Process.Start(objInfo)
-            objProcess.StandardInput.Write(strInput)
-            objProcess.StandardInput.Close()
-            Dim strOutput As String = objProcess.StandardOutput.ReadToEnd().Trim()
+    Private Sub Run(ByVal strProgram As String, ByVal strArguments As String)
+        Using objProcess As Process = Process.Start(New ProcessStartInfo(strProgram, strArguments) With {.UseShellExecute = False})
             objProcess.WaitForExit()
             Assert.Equal(0, objProcess.ExitCode)
-            Return strOutput
         End Using
-    End Function
+    End Sub
 
     ''' <summary>
-    ''' Runs SQL on the test's database with sqlite3 and returns what it prints.
+    ''' Runs SQL on the test's database, its ? bound to the values, and returns the rows it reads,
+    ''' one a line with the columns joined by |.
     ''' </summary>
-    Protected Function RunSQL(ByVal strSQL As String) As String
-        Return Run("sqlite3", """" & Path.Combine(Application.StartupPath, "carTunesDB.mdb") & """", strSQL)
+    Protected Function RunSQL(ByVal strSQL As String, ByVal ParamArray arrValues() As Object) As String
+        Dim lstRows As New List(Of String)
+        Using objConn As New SqliteConnection("Data Source=" & Path.Combine(Application.StartupPath, "carTunesDB.mdb"))
+            objConn.Open()
+            Dim objCmd As New SqliteCommand(strSQL, objConn)
+            For Each objValue As Object In arrValues
+                objCmd.Parameters.Add(New SqliteParameter With {.Value = objValue})
+            Next
+            Using objReader As SqliteDataReader = objCmd.ExecuteReader()
+                While objReader.Read()
+                    lstRows.Add(String.Join("|", Enumerable.Range(0, objReader.FieldCount).Select(Function(intColumn) objReader(intColumn))))
+                End While
+            End Using
+        End Using
+        Return String.Join(vbLf, lstRows)
     End Function
 
     Protected Sub AddSong(ByVal strArtist As String, ByVal strAlbum As String, ByVal strTitle As String, Optional ByVal strLocation As String = "")
-        RunSQL("INSERT INTO Songs(Artist, Album, Title, Location) VALUES('" & strArtist & "', '" & strAlbum & "', '" & strTitle & "', '" & strLocation & "');")
+        RunSQL("INSERT INTO Songs(Artist, Album, Title, Location) VALUES(?, ?, ?, ?)", strArtist, strAlbum, strTitle, strLocation)
     End Sub
 
     ''' <summary>

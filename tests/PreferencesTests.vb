@@ -45,7 +45,7 @@ Public Class PreferencesTests
     <Fact> Public Sub GeneralShowsTheDefaultsAndApplySavesThemForTheNextStart()
         AddSong("Beatles", "Help", "Yesterday")
         AddSong("abba", "Waterloo", "Waterloo")
-        RunSQL("UPDATE Preferences SET SortByDefault = 'album', ShuffleOnByDefault = '1';")
+        RunSQL("UPDATE Preferences SET SortByDefault = ?, ShuffleOnByDefault = ?", "album", "1")
         Dim objMain As Form1 = OpenMain()
 
         Dim objPrefs As frmPreferences = OpenPreferences(objMain)
