@@ -59,7 +59,8 @@ Public Class Form1
     Dim strJustThisModeDetails As String = ""
     Dim shtShuffleMode As Int16 = SHUFFLEMODE_OFF
     ''' <summary>
-    ''' Counts Play taps while JustThis mode is on; GetNextSong sets and clears it.
+    ''' Counts Play taps while JustThis mode is on; GetNextSong sets and clears it, and the end of a
+    ''' song sets it.
     ''' </summary>
     Dim intNumTapsPlay As Int16 = 0
     Dim intNumTapsPause As Int16 = 0
@@ -556,8 +557,10 @@ Public Class Form1
         ' The list box is bound straight to this table, so a list index is also a row index into
         ' dsSongs.Tables("Songs"). Every Rows(lbxSongs.SelectedIndex) lookup depends on this, so
         ' the list must never be sorted or filtered on its own.
-        lbxSongs.DataSource = dsSongs.Tables("Songs")
+        ' DisplayMember is set first: under Mono, setting it after DataSource clears the selection
+        ' that the binding makes on the first row.
         lbxSongs.DisplayMember = "ItemData"
+        lbxSongs.DataSource = dsSongs.Tables("Songs")
 
         dadSongs = Nothing
         lbxSongs.Focus()
@@ -921,12 +924,16 @@ Public Class Form1
                 lblStatusDetails.Font = New Font("Tahoma", 12, FontStyle.Italic, GraphicsUnit.Point)
                 lblStatusHeader.Text = "Song stopped..."
                 lblStatusDetails.Text = ctlWMP.currentMedia.name
-            ' At the end of a song the selection moves one row down, wrapping from the last row to
-            ' 0. The one-second timer then loads that song; the URL is not changed inside this
-            ' event itself.
+            ' At the end of a song with JustThis off the selection moves one row down, wrapping
+            ' from the last row to 0. The one-second timer then loads that song; the URL is not
+            ' changed inside this event itself.
             Case WMPSTATE_ENDOFSONG
                 blnTransitioning = True
-                If lbxSongs.SelectedIndex = lbxSongs.Items.Count - 1 Then
+                If shtJustThisMode <> JUSTTHIS_OFF Then
+                    ' The selection stays on the song that ended, and GetNextSong moves on from it
+                    ' to the next song of the mode, as at a second Play tap.
+                    intNumTapsPlay = 1
+                ElseIf lbxSongs.SelectedIndex = lbxSongs.Items.Count - 1 Then
                     lbxSongs.SelectedIndex = 0
                 Else
                     lbxSongs.SelectedIndex += 1

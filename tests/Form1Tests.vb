@@ -95,10 +95,9 @@ Public Class Form1Tests
     <Fact> Public Sub PlayStopPauseAndRestartTheSelectedSong()
         Dim objForm As Form1 = OpenWithSongs()
         Dim lstStates As List(Of Integer) = PlayStates(objForm)
-        SelectRow(objForm, 2)
         Click(objForm, "cmdPlaySong")
         Assert.Equal("Now playing... ", Header(objForm))
-        Assert.Equal("Yesterday", Details(objForm))
+        Assert.Equal("SOS", Details(objForm))
 
         Click(objForm, "cmdStopSong")
         Assert.Equal("Song stopped...", Header(objForm))
@@ -110,7 +109,7 @@ Public Class Form1Tests
         Click(objForm, "cmdRestartSong")
         Assert.Equal("Now playing... ", Header(objForm))
         Assert.Equal({9, 3, 1, 9, 3, 2, 3, 1, 3}, lstStates)
-        Assert.Equal("Yesterday", Details(objForm))
+        Assert.Equal("SOS", Details(objForm))
     End Sub
 
     <Fact> Public Sub EndOfTheLastSongPlaysTheFirstASecondLater()
@@ -120,6 +119,18 @@ Public Class Form1Tests
         Assert.Equal("Yesterday", Details(objForm))
         Assert.True(WaitFor(Function() Selected(objForm) = 0))
         Assert.True(WaitFor(Function() Details(objForm) = "SOS" And Header(objForm) = "Now playing... "))
+    End Sub
+
+    <Fact> Public Sub EndOfTheAlbumsLastSongInJustThisAlbumPlaysTheAlbumsFirst()
+        Dim objForm As Form1 = OpenWithSongs(1)
+        Dim objPlayer As AxWMPLib.AxWindowsMediaPlayer = Member(objForm, "_ctlWMP")
+        Dim lstPlayed As New List(Of String)
+        AddHandler objPlayer.PlayStateChange, Sub(objSender, e) If e.newState = 3 Then lstPlayed.Add(objPlayer.currentMedia.name)
+        Click(objForm, "cmdPlayJustThisAlbum")
+        Click(objForm, "cmdPlaySong")
+        Assert.True(WaitFor(Function() lstPlayed.Count = 2))
+        Assert.Equal({"Waterloo", "SOS"}, lstPlayed)
+        Assert.Equal("Now playing... (JustThis mode on: playing album ""Waterloo"")", Header(objForm))
     End Sub
 
     <Fact> Public Sub ShufflePlaysARandomOtherSongWhileOn()
