@@ -577,7 +577,7 @@ Public Class Form1
         Dim objRand As New Random(Now.Millisecond)
 
         ' Next excludes its upper bound, giving 0 to Count - 1. On an empty list it returns 0, and
-        ' setting SelectedIndex to 0 then throws.
+        ' setting SelectedIndex to 0 then throws, so callers call this only with songs listed.
         intNewIndex = objRand.Next(0, lbxSongs.Items.Count)
         intExtraCount = 0
 
@@ -589,8 +589,8 @@ Public Class Form1
         End While
 
         lbxSongs.SelectedIndex = intNewIndex
-        ' With shuffle on, GetNextSong reads the new selection and its caller sets the URL. So the
-        ' song is loaded here only when shuffle is off, as for the Randomize button.
+        ' With shuffle on, GetNextSong reads the new selection and its caller sets the URL, as the
+        ' Randomize button does itself. So the song is loaded here only when shuffle is off.
         If shtShuffleMode = SHUFFLEMODE_OFF Then
             ctlWMP.URL() = dsSongs.Tables("Songs").Rows(lbxSongs.SelectedIndex).Item("Location")
         End If
@@ -882,8 +882,11 @@ Public Class Form1
         ctlWMP.Ctlcontrols.stop()
         ctlWMP.Ctlcontrols.play()
 
-        lblStatusHeader.Text = "Now playing... " & IIf(shtJustThisMode = JUSTTHIS_OFF, "", strJustThisModeDetails)
-        lblStatusDetails.Text = ctlWMP.currentMedia.name
+        ' Before any song is loaded there is no current media, and nothing plays.
+        If Not ctlWMP.currentMedia Is Nothing Then
+            lblStatusHeader.Text = "Now playing... " & IIf(shtJustThisMode = JUSTTHIS_OFF, "", strJustThisModeDetails)
+            lblStatusDetails.Text = ctlWMP.currentMedia.name
+        End If
 
         lbxSongs.Focus()
 
@@ -893,8 +896,11 @@ Public Class Form1
         ' The toggle is this counter, not the player's state: 1 means the last tap paused.
         If intNumTapsPause = 1 Then
             intNumTapsPause = 0
-            lblStatusHeader.Text = "Now playing... " & IIf(shtJustThisMode = JUSTTHIS_OFF, "", strJustThisModeDetails)
-            lblStatusDetails.Text = ctlWMP.currentMedia.name
+            ' Before any song is loaded there is no current media, and nothing plays.
+            If Not ctlWMP.currentMedia Is Nothing Then
+                lblStatusHeader.Text = "Now playing... " & IIf(shtJustThisMode = JUSTTHIS_OFF, "", strJustThisModeDetails)
+                lblStatusDetails.Text = ctlWMP.currentMedia.name
+            End If
             ctlWMP.Ctlcontrols.play()
         Else
             intNumTapsPause = 1
@@ -1043,7 +1049,13 @@ Public Class Form1
 #End Region
 
     Private Sub cmdRandomize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRandomize.Click
+        ' An empty list, as before the first sync, has no song to pick.
+        If lbxSongs.Items.Count = 0 Then Exit Sub
         PlayRandomSong()
+        ' With shuffle on PlayRandomSong only moves the selection, so the picked song is loaded here.
+        If shtShuffleMode = SHUFFLEMODE_ON Then
+            ctlWMP.URL = dsSongs.Tables("Songs").Rows(lbxSongs.SelectedIndex).Item("Location")
+        End If
     End Sub
 
     ''' <summary>

@@ -95,6 +95,10 @@ Public Class Form1Tests
     <Fact> Public Sub PlayStopPauseAndRestartTheSelectedSong()
         Dim objForm As Form1 = OpenWithSongs()
         Dim lstStates As List(Of Integer) = PlayStates(objForm)
+        Click(objForm, "cmdRestartSong")
+        Click(objForm, "cmdPauseSong")
+        Click(objForm, "cmdPauseSong")
+        Assert.Equal("", Details(objForm))
         Click(objForm, "cmdPlaySong")
         Assert.Equal("Now playing... ", Header(objForm))
         Assert.Equal("SOS", Details(objForm))
@@ -150,7 +154,7 @@ Public Class Form1Tests
         Assert.Equal("SOS", Details(objForm))
     End Sub
 
-    <Fact> Public Sub RandomizeSelectsAnotherSongAndPlaysItWhileShuffleIsOff()
+    <Fact> Public Sub RandomizeSelectsAnotherSongAndPlaysIt()
         Dim objForm As Form1 = OpenWithSongs()
         Dim lstStates As List(Of Integer) = PlayStates(objForm)
         SelectRow(objForm, 0)
@@ -163,7 +167,13 @@ Public Class Form1Tests
         lstStates.Clear()
         Click(objForm, "cmdRandomize")
         Assert.NotEqual(intPlayed, Selected(objForm))
-        Assert.Empty(lstStates)
+        Assert.Equal({9, 3}, lstStates)
+        Assert.Equal(Split(Items(objForm)(Selected(objForm)), " > ").Last(), Details(objForm))
+
+        RunSQL("DELETE FROM Songs")
+        Click(objForm, "btnSortByArtist")
+        Click(objForm, "cmdRandomize")
+        Assert.Empty(Items(objForm))
     End Sub
 
     <Fact> Public Sub JustThisKeepsToTheSelectedArtistOrAlbumUntilClear()
