@@ -19,7 +19,7 @@ CREATE TABLE MediaLocations (
     MediaLocation TEXT COLLATE NOCASE
 );
 
--- One row: SavePreferences only updates it.
+-- One row: SavePreferences updates it, and adds it only to an empty table.
 CREATE TABLE Preferences (
     SortByDefault TEXT COLLATE NOCASE,
     ShuffleOnByDefault TEXT COLLATE NOCASE

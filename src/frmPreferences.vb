@@ -105,7 +105,7 @@ Public Class frmPreferences
         End If
 
         ' Shuffle is saved as "1" unless No is checked. For example, an empty Preferences table
-        ' leaves both unchecked, and Apply then saves "1".
+        ' leaves both unchecked, and Apply then saves "1" in the row it adds.
         If radShuffleDefaultNo.Checked = True Then
             blnShuffleOnByDefault = "0"
         Else
@@ -114,10 +114,15 @@ Public Class frmPreferences
 
         prefsCMD.CommandType = CommandType.Text
         ' With no WHERE clause this sets every Preferences row. LoadPreferences reads only the
-        ' first one.
+        ' first one. An empty table gets its row here, so that the values are still saved.
         prefsCMD.CommandText = "UPDATE Preferences SET SortByDefault = '" & strSortByDefault & _
         "', ShuffleOnByDefault = '" & blnShuffleOnByDefault & "';"
-        prefsCMD.ExecuteNonQuery()
+        If prefsCMD.ExecuteNonQuery() = 0 Then
+            prefsCMD.CommandText = "INSERT INTO Preferences(SortByDefault, ShuffleOnByDefault) VALUES(?, ?)"
+            prefsCMD.Parameters.AddWithValue("@SortByDefault", strSortByDefault)
+            prefsCMD.Parameters.AddWithValue("@ShuffleOnByDefault", blnShuffleOnByDefault)
+            prefsCMD.ExecuteNonQuery()
+        End If
         prefsCMD = Nothing
     End Sub
 
