@@ -639,8 +639,8 @@ Public Class Form1
     Public Function GetNextSong() As String
         Dim strFilenameOfNextSong As String = ""
 
-        'only switch the song if there is more than one song
-        If lbxSongs.Items.Count > 1 Then
+        'only pick a song if there is one; with a single song it is picked again
+        If lbxSongs.Items.Count > 0 Then
 
             If shtJustThisMode = JUSTTHIS_OFF Then
 

@@ -114,6 +114,11 @@ Public Class Form1Tests
         Assert.Equal("Now playing... ", Header(objForm))
         Assert.Equal({9, 3, 1, 9, 3, 2, 3, 1, 3}, lstStates)
         Assert.Equal("SOS", Details(objForm))
+
+        RunSQL("DELETE FROM Songs WHERE Title <> ?", "Yesterday")
+        Click(objForm, "btnSortByArtist")
+        Click(objForm, "cmdPlaySong")
+        Assert.Equal("Yesterday", Details(objForm))
     End Sub
 
     <Fact> Public Sub EndOfTheLastSongPlaysTheFirstASecondLater()
