@@ -21,9 +21,6 @@ Public Class Form1
     ''' </summary>
     Const STR_MAXROWS As String = "500"
 
-    ''' <summary>
-    ''' These values are repeated as literals in UpdateSongsList and LoadPreferences.
-    ''' </summary>
     Const INT_SORTBY_ARTIST As Integer = 1
     Const INT_SORTBY_SONG As Integer = 2
     Const INT_SORTBY_ALBUM As Integer = 3
@@ -536,16 +533,14 @@ Public Class Form1
 
         Dim dadSongs As OleDbDataAdapter
 
-        ' The case values 1, 2 and 3 are the INT_SORTBY_ constants, also written as bare numbers
-        ' in LoadPreferences; all three places must agree.
         Select Case intSortType
-            Case 1
+            Case INT_SORTBY_ARTIST
                 ' The adapter gets the connection string rather than objConn, so Fill opens and
                 ' closes its own connection.
                 dadSongs = New OleDbDataAdapter(strQueryByArtist, strDBConn)
-            Case 3
+            Case INT_SORTBY_ALBUM
                 dadSongs = New OleDbDataAdapter(strQueryByAlbum, strDBConn)
-            Case 2
+            Case INT_SORTBY_SONG
                 dadSongs = New OleDbDataAdapter(strQueryBySong, strDBConn)
             Case Else
                 Throw New Exception("CarTunes Internal Error: The SortBy value was unexpected. I don't know what to do with " & intSortType.ToString & ".")
@@ -709,23 +704,23 @@ Public Class Form1
 
             ' Any unrecognised sort value falls back to artist.
             If strSortDefault = "ALBUM" Then
-                intSortType = 3
+                intSortType = INT_SORTBY_ALBUM
             ElseIf strSortDefault = "ARTIST" Then
-                intSortType = 1
+                intSortType = INT_SORTBY_ARTIST
             ElseIf strSortDefault = "SONG" Then
-                intSortType = 2
+                intSortType = INT_SORTBY_SONG
             Else
-                intSortType = 1
+                intSortType = INT_SORTBY_ARTIST
             End If
 
             strShuffleDefault = Convert.ToString(objDR("ShuffleOnByDefault")).ToUpper
 
             ' Shuffle is on only for the exact text "1".
             If strShuffleDefault = "1" Then
-                shtShuffleMode = 1
+                shtShuffleMode = SHUFFLEMODE_ON
                 btnShuffle.Text = "Shuffle ON"
             Else
-                shtShuffleMode = 0
+                shtShuffleMode = SHUFFLEMODE_OFF
             End If
         End If
 
