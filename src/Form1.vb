@@ -156,7 +156,7 @@ Public Class Form1
         Dim objCmd As OleDbCommand
         Dim rst As OleDbDataReader
 
-        Dim objMP3Dirs() As FileInfo = objDirInfo.GetFiles("*.mp3")
+        Dim objMP3Files() As FileInfo = objDirInfo.GetFiles("*.mp3")
         Dim dirList() As DirectoryInfo = objDirInfo.GetDirectories("*")
         Dim strTitle As String
         Dim strArtist As String
@@ -191,7 +191,7 @@ Public Class Form1
                 Next
             End If
 
-            For Each objSong As FileInfo In objMP3Dirs
+            For Each objSong As FileInfo In objMP3Files
 
 
                 'look to see if the file has een inserted before
@@ -266,7 +266,7 @@ Public Class Form1
         Dim objCmd As OleDbCommand
         Dim rst As OleDbDataReader
 
-        Dim objMP3Dirs() As FileInfo = objDirInfo.GetFiles("*.mp3")
+        Dim objMP3Files() As FileInfo = objDirInfo.GetFiles("*.mp3")
         Dim dirList() As DirectoryInfo = objDirInfo.GetDirectories("*")
         Dim strTitle As String
         Dim strArtist As String
@@ -302,7 +302,7 @@ Public Class Form1
                 Next
             End If
 
-            For Each objSong As FileInfo In objMP3Dirs
+            For Each objSong As FileInfo In objMP3Files
 
                 'look to see if the file has een inserted before
                 objCmd.CommandText = _
@@ -361,7 +361,7 @@ Public Class Form1
         Dim objCmd As OleDbCommand
         Dim rst As OleDbDataReader
 
-        Dim objMP3Dirs() As FileInfo = objDirInfo.GetFiles("*.wma")
+        Dim objWMAFiles() As FileInfo = objDirInfo.GetFiles("*.wma")
         Dim dirList() As DirectoryInfo = objDirInfo.GetDirectories("*")
         Dim strTitle As String
         Dim strArtist As String
@@ -394,7 +394,7 @@ Public Class Form1
                 Next
             End If
 
-            For Each objSong As FileInfo In objMP3Dirs
+            For Each objSong As FileInfo In objWMAFiles
 
                 'look to see if the file has een inserted before
                 objCmd.CommandText = _

@@ -92,8 +92,8 @@ Public Class frmPreferences
 
     Private Sub SavePreferences()
         Dim prefsCMD As OleDbCommand = objConn.CreateCommand()
-        Dim strSortByDefault As Object
-        Dim blnShuffleOnByDefault As Object
+        Dim strSortByDefault As String
+        Dim strShuffleOnByDefault As String
 
         ' Anything not Album or Artist is saved as SONG, including no option checked.
         If radSortByAlbum.Checked = True Then
@@ -107,20 +107,20 @@ Public Class frmPreferences
         ' Shuffle is saved as "1" unless No is checked. For example, an empty Preferences table
         ' leaves both unchecked, and Apply then saves "1" in the row it adds.
         If radShuffleDefaultNo.Checked = True Then
-            blnShuffleOnByDefault = "0"
+            strShuffleOnByDefault = "0"
         Else
-            blnShuffleOnByDefault = "1"
+            strShuffleOnByDefault = "1"
         End If
 
         prefsCMD.CommandType = CommandType.Text
         ' With no WHERE clause this sets every Preferences row. LoadPreferences reads only the
         ' first one. An empty table gets its row here, so that the values are still saved.
         prefsCMD.CommandText = "UPDATE Preferences SET SortByDefault = '" & strSortByDefault & _
-        "', ShuffleOnByDefault = '" & blnShuffleOnByDefault & "';"
+        "', ShuffleOnByDefault = '" & strShuffleOnByDefault & "';"
         If prefsCMD.ExecuteNonQuery() = 0 Then
             prefsCMD.CommandText = "INSERT INTO Preferences(SortByDefault, ShuffleOnByDefault) VALUES(?, ?)"
             prefsCMD.Parameters.AddWithValue("@SortByDefault", strSortByDefault)
-            prefsCMD.Parameters.AddWithValue("@ShuffleOnByDefault", blnShuffleOnByDefault)
+            prefsCMD.Parameters.AddWithValue("@ShuffleOnByDefault", strShuffleOnByDefault)
             prefsCMD.ExecuteNonQuery()
         End If
         prefsCMD = Nothing
