@@ -133,7 +133,7 @@ Public Class Form1
             ' non-ASCII letters are dropped; the bytes of "Abc" followed by zero padding give
             ' "Abc".
             If Asc(buffChars(i)) < 127 And Asc(buffChars(i)) > 31 Then
-                objSB.Append(buffChars(i).ToString)
+                objSB.Append(buffChars(i))
             End If
         Next
 
@@ -228,13 +228,13 @@ Public Class Form1
 
                         'check to see if there is a tag preceding the last portion of the file
                         If ConvertBytes(tagbuff) = "TAG" Then
-                            strTitle = ConvertBytes(objBR.ReadBytes(30)).ToString.Trim
-                            strArtist = ConvertBytes(objBR.ReadBytes(30)).ToString.Trim
+                            strTitle = ConvertBytes(objBR.ReadBytes(30)).Trim
+                            strArtist = ConvertBytes(objBR.ReadBytes(30)).Trim
                             strComposer = ""
-                            strAlbum = ConvertBytes(objBR.ReadBytes(30)).ToString.Trim
-                            strYear = ConvertBytes(objBR.ReadBytes(4)).ToString.Trim
-                            strDetails = ConvertBytes(objBR.ReadBytes(30)).ToString.Trim
-                            strGenre = ConvertBytes(objBR.ReadBytes(1)).ToString.Trim
+                            strAlbum = ConvertBytes(objBR.ReadBytes(30)).Trim
+                            strYear = ConvertBytes(objBR.ReadBytes(4)).Trim
+                            strDetails = ConvertBytes(objBR.ReadBytes(30)).Trim
+                            strGenre = ConvertBytes(objBR.ReadBytes(1)).Trim
 
 
                             lblStatusDetails.Text = "Adding MP3 song " & strTitle & " from album " & strAlbum & "..."
@@ -587,7 +587,7 @@ Public Class Form1
         ' With shuffle on, GetNextSong reads the new selection and its caller sets the URL, as the
         ' Randomize button does itself. So the song is loaded here only when shuffle is off.
         If shtShuffleMode = SHUFFLEMODE_OFF Then
-            ctlWMP.URL() = dsSongs.Tables("Songs").Rows(lbxSongs.SelectedIndex).Item("Location")
+            ctlWMP.URL = dsSongs.Tables("Songs").Rows(lbxSongs.SelectedIndex).Item("Location")
         End If
         objRand = Nothing
     End Sub
@@ -862,8 +862,7 @@ Public Class Form1
     ''' An empty string from GetNextSong is passed on to the player as it is.
     ''' </summary>
     Private Sub cmdPlaySong_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPlaySong.Click
-        Dim strBuff As String = GetNextSong()
-        ctlWMP.URL = strBuff
+        ctlWMP.URL = GetNextSong()
     End Sub
 
     Private Sub cmdStopSong_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStopSong.Click
