@@ -576,9 +576,9 @@ Public Class Form1
         intNewIndex = objRand.Next(0, lbxSongs.Items.Count)
         intExtraCount = 0
 
-        ' Redraws while the pick equals the current selection, at most 11 extra times, since the
-        ' cap is WMPSTATE_READY (10). With a single song the same row is kept.
-        While intNewIndex = lbxSongs.SelectedIndex And intExtraCount <= WMPSTATE_READY
+        ' Redraws while the pick equals the current selection, at most 11 extra times. With a
+        ' single song the same row is kept.
+        While intNewIndex = lbxSongs.SelectedIndex And intExtraCount <= 10
             intNewIndex = objRand.Next(0, lbxSongs.Items.Count)
             intExtraCount += 1
         End While
